@@ -189,7 +189,7 @@ Public Class F_Principal
         Dim DC As String
         ' Appends the country letters as digits (E = 14, S = 28) plus "00", and the check digits
         ' are 98 minus the remainder mod 97, as in the IBAN rule.
-        DC = 98 - CalcularModulo(CCC & "142800", 97)
+        DC = Format(98 - CalcularModulo(CCC & "142800", 97), "00")
         IBAN_ES = "ES" & DC & CCC
     End Function
 
