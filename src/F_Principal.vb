@@ -124,7 +124,7 @@ Public Class F_Principal
         Dim Correlatiu As Boolean = False
         Dim Codi_Camp As String = ""
         Dim Comanda_SQL As OleDbCommand
-        Dim Dr_SQL As OleDbDataReader
+        Dim Dr_SQL As OleDbDataReader = Nothing
         Dim nCorrelatiu As Long, nLong As Short, SQL As String, Codi_Str As String
         Correlatiu = False
         nLong = 0
@@ -182,6 +182,8 @@ Public Class F_Principal
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Nou Codi", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Nou_Codi = -1
+        Finally
+            If Dr_SQL IsNot Nothing Then Dr_SQL.Close()
         End Try
     End Function
 
