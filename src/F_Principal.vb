@@ -50,8 +50,6 @@ Public Class F_Principal
 
     Private Sub B_ESTRUCTURA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles B_ESTRUCTURA.Click
         Dim Comanda_SQL As OleDbCommand = New OleDbCommand
-        Dim Com_SQL As OleDbCommand = New OleDbCommand
-        Dim pathname As String
 
         Try
             B_ESTRUCTURA.Enabled = False
